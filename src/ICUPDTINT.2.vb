@@ -316,6 +316,7 @@ Partial Public Class ICUpdtINT
         Dim Str1 As String
 
         If AddMode = VariantType.Empty Then
+            misErrors = VariantType.Empty
             dbDate = vochdate.Value
             Str1 = ""
             Str1 = getitem(dsnCompType, dsnCompStr, "select max(postdate) as postdate from adsetup ")

@@ -12,6 +12,7 @@ Partial Public Class ICUpdtINT
     ''' </summary>
     Private Sub Datagridupdate1(ByVal M_RowIndex As Double, ByVal MIs_HelpKey As Boolean, ByVal MIsEdit As Boolean)
         Dim mdt As DataTable
+        Dim sHelp As String
         ' Does nothing outside add/edit mode, on a read-only grid, or on an empty grid, because
         ' CurrentCell would be Nothing there.
         If (AddMode >= 1) And (DataGridView1.ReadOnly = False) _
@@ -25,11 +26,11 @@ Partial Public Class ICUpdtINT
             If MIs_HelpKey = True Then
                 With DataGridView1
                     If UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "ITEMCODE" Then
-                        DataGridView1.CurrentRow.Cells("itemcode").Value = HelpShow("itemcode", Me.Name, "", "itemcode", 0, "")
+                        sHelp = HelpShow("itemcode", Me.Name, "", "itemcode", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("itemcode").Value = sHelp
                     ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "REFITEMCODE" Then
-                        DataGridView1.CurrentRow.Cells("refitemcode").Value = HelpShow("refitemcode", Me.Name, "", "refitemcode", 0, "")
+                        sHelp = HelpShow("refitemcode", Me.Name, "", "refitemcode", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("refitemcode").Value = sHelp
                     ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "PKNGUNIT" Then
-                        DataGridView1.CurrentRow.Cells("pkngunit").Value = HelpShow("unitcode", Me.Name, "", "unitdesc", 0, "")
+                        sHelp = HelpShow("unitcode", Me.Name, "", "unitdesc", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("pkngunit").Value = sHelp
                     End If
                     .Focus()
                 End With
@@ -39,7 +40,7 @@ Partial Public Class ICUpdtINT
                     ' Typing "?" in the code cell opens the lookup instead of searching for a
                     ' literal "?".
                     If DataGridView1.CurrentRow.Cells("itemcode").Value = "?" Then
-                        DataGridView1.CurrentRow.Cells("itemcode").Value = HelpShow("itemcode", Me.Name, "", "itemcode", 0, "")
+                        sHelp = HelpShow("itemcode", Me.Name, "", "itemcode", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("itemcode").Value = sHelp
                     End If
                     ' Only items not cancelled and not inactive are matched. A NULL flag counts as
                     ' active.
@@ -94,7 +95,7 @@ Partial Public Class ICUpdtINT
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "H_ITEMCODE" Then
                     ' A click on the H_ITEMCODE column always opens the lookup, with no "?"
                     ' needed. The result is then checked the same way as a typed code.
-                    DataGridView1.CurrentRow.Cells("itemcode").Value = HelpShow("itemcode", Me.Name, "", "itemcode", 0, "")
+                    sHelp = HelpShow("itemcode", Me.Name, "", "itemcode", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("itemcode").Value = sHelp
                     mQuery = "Select a.* from icitems" & sYearTag & " a "
                     mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
                     mQuery = mQuery & "and (a.inactive is null or a.inactive<=0) "
@@ -135,7 +136,7 @@ Partial Public Class ICUpdtINT
 
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "REFITEMCODE" Then
                     If DataGridView1.CurrentRow.Cells("refitemcode").Value = "?" Then
-                        DataGridView1.CurrentRow.Cells("refitemcode").Value = HelpShow("refitemcode", Me.Name, "", "refitemcode", 0, "")
+                        sHelp = HelpShow("refitemcode", Me.Name, "", "refitemcode", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("refitemcode").Value = sHelp
                     End If
                     mQuery = "Select a.* from icitems" & sYearTag & " a "
                     mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
@@ -184,7 +185,7 @@ Partial Public Class ICUpdtINT
                     End If
 
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "H_REFITEMCODE" Then
-                    DataGridView1.CurrentRow.Cells("refitemcode").Value = HelpShow("refitemcode", Me.Name, "", "refitemcode", 0, "")
+                    sHelp = HelpShow("refitemcode", Me.Name, "", "refitemcode", 0, "") : If sHelp <> "" Then DataGridView1.CurrentRow.Cells("refitemcode").Value = sHelp
                     mQuery = "Select a.* from icitems" & sYearTag & " a "
                     mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
                     mQuery = mQuery & "and (a.inactive is null or a.inactive<=0) "
@@ -263,14 +264,14 @@ Partial Public Class ICUpdtINT
     Private Sub h_tobrancode_Click(sender As Object, e As EventArgs) Handles h_tobrancode.Click
         ' Lookups are blocked outside add/edit mode.
         If AddMode < 1 Then Exit Sub
-        tobrancode.Text = HelpShow("brancode", Me.Name, Val(tobrancode.Text), "brancode", CInt(Val(tobrancode.Text)), "")
+        Dim sHelp As String = HelpShow("brancode", Me.Name, Val(tobrancode.Text), "brancode", CInt(Val(tobrancode.Text)), "") : If sHelp <> "" Then tobrancode.Text = sHelp
         tobrancode.Focus()
     End Sub
     Private Sub tobrancode_KeyDown(sender As Object, e As KeyEventArgs) Handles tobrancode.KeyDown
         If AddMode < 1 Then Exit Sub
         ' F2 opens the branch lookup, just like the help button does.
         If e.KeyCode = Keys.F2 Then
-            tobrancode.Text = HelpShow("brancode", Me.Name, Val(tobrancode.Text), "brancode", CInt(Val(tobrancode.Text)), "")
+            Dim sHelp As String = HelpShow("brancode", Me.Name, Val(tobrancode.Text), "brancode", CInt(Val(tobrancode.Text)), "") : If sHelp <> "" Then tobrancode.Text = sHelp
             tobrancode.Focus()
         End If
     End Sub
@@ -286,7 +287,8 @@ Partial Public Class ICUpdtINT
             If dt.Rows.Count >= 1 Then
                 tobrandesc.Text = IIf(IsDBNull(dt.Rows(0)("brandesc")), "", dt.Rows(0)("brandesc"))
             End If
-        ElseIf Val(tobrancode.Text) <> 0 And AddMode >= 1 Then
+        End If
+        If Val(tobrancode.Text) <> 0 And tobrandesc.Text = "" And AddMode >= 1 Then
             MsgBox("Invalid Code, Please re-enter correct one!")
             tobrancode.Focus()
         End If
@@ -295,13 +297,13 @@ Partial Public Class ICUpdtINT
 
     Private Sub h_fmbrancode_Click(sender As Object, e As EventArgs) Handles h_fmbrancode.Click
         If AddMode < 1 Then Exit Sub
-        fmbrancode.Text = HelpShow("brancode", Me.Name, Val(fmbrancode.Text), "brancode", CInt(Val(fmbrancode.Text)), "")
+        Dim sHelp As String = HelpShow("brancode", Me.Name, Val(fmbrancode.Text), "brancode", CInt(Val(fmbrancode.Text)), "") : If sHelp <> "" Then fmbrancode.Text = sHelp
         fmbrancode.Focus()
     End Sub
     Private Sub fmbrancode_KeyDown(sender As Object, e As KeyEventArgs) Handles fmbrancode.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            fmbrancode.Text = HelpShow("brancode", Me.Name, Val(fmbrancode.Text), "brancode", CInt(Val(fmbrancode.Text)), "")
+            Dim sHelp As String = HelpShow("brancode", Me.Name, Val(fmbrancode.Text), "brancode", CInt(Val(fmbrancode.Text)), "") : If sHelp <> "" Then fmbrancode.Text = sHelp
             fmbrancode.Focus()
         End If
     End Sub
@@ -318,7 +320,8 @@ Partial Public Class ICUpdtINT
             If dt.Rows.Count >= 1 Then
                 fmbrandesc.Text = IIf(IsDBNull(dt.Rows(0)("brandesc")), "", dt.Rows(0)("brandesc"))
             End If
-        ElseIf Val(fmbrancode.Text) <> 0 And AddMode >= 1 Then
+        End If
+        If Val(fmbrancode.Text) <> 0 And fmbrandesc.Text = "" And AddMode >= 1 Then
             MsgBox("Invalid Code, Please re-enter correct one!")
             fmbrancode.Focus()
         End If

@@ -45,14 +45,14 @@ Partial Public Class ICUpdtINT
         If AddMode < 1 Then Exit Sub
         ' The lookup uses the receiving branch from tobrancode, while the sending-branch fields
         ' use fmbrancode. A non-numeric branch code is passed as 0.
-        gltobranch.Text = HelpShow("acctcode", CStr(Me.Name), gltobranch.Text, "acctcode", Val(tobrancode.Text), "")
+        Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), gltobranch.Text, "acctcode", Val(tobrancode.Text), "") : If sHelp <> "" Then gltobranch.Text = sHelp
         gltobranch.Focus()
     End Sub
 
     Private Sub gltobranch_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gltobranch.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            gltobranch.Text = HelpShow("acctcode", CStr(Me.Name), gltobranch.Text, "acctcode", Val(tobrancode.Text), "")
+            Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), gltobranch.Text, "acctcode", Val(tobrancode.Text), "") : If sHelp <> "" Then gltobranch.Text = sHelp
             gltobranch.Focus()
         End If
     End Sub
@@ -74,12 +74,11 @@ Partial Public Class ICUpdtINT
                 ' conversion.
                 gltobranch_desc.Text = IIf(IsDBNull(lReader.Rows(0)("acctdesc")), "", lReader.Rows(0)("acctdesc"))
             End If
-        Else
-            If Len(Trim(gltobranch.Text)) <> 0 And AddMode >= 1 Then
+        End If
+        If Len(Trim(gltobranch.Text)) <> 0 And gltobranch_desc.Text = "" And AddMode >= 1 Then
                 MsgBox("Invalid Code, Please re-enter correct one!")
                 gltobranch.Focus()
             End If
-        End If
         Exit Sub
 
     End Sub
@@ -89,14 +88,14 @@ Partial Public Class ICUpdtINT
         ' Same rule as on the receiving side: the lookup works only while adding and uses the
         ' branch in fmbrancode.
         If AddMode < 1 Then Exit Sub
-        glfmbranch.Text = HelpShow("acctcode", CStr(Me.Name), glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "")
+        Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "") : If sHelp <> "" Then glfmbranch.Text = sHelp
         glfmbranch.Focus()
     End Sub
 
     Private Sub glfmbranch_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles glfmbranch.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            glfmbranch.Text = HelpShow("acctcode", CStr(Me.Name), glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "")
+            Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "") : If sHelp <> "" Then glfmbranch.Text = sHelp
             glfmbranch.Focus()
         End If
     End Sub
@@ -113,13 +112,12 @@ Partial Public Class ICUpdtINT
                 glfmbranch_desc.Text = IIf(IsDBNull(lReader.Rows(0)("acctdesc")), "", lReader.Rows(0)("acctdesc"))
             End If
 
-        Else
-            If Len(Trim(glfmbranch.Text)) <> 0 And AddMode >= 1 Then
+        End If
+        If Len(Trim(glfmbranch.Text)) <> 0 And glfmbranch_desc.Text = "" And AddMode >= 1 Then
                 MsgBox("Invalid Code, Please re-enter correct one!")
                 glfmbranch.Focus()
             End If
 
-        End If
 
         Exit Sub
 

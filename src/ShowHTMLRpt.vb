@@ -5,7 +5,7 @@
 Public Class ShowHTMLRpt
     Inherits Form
 
-    Friend WithEvents WebBrowser1 As New WebBrowser
+    Friend WithEvents WebBrowser1 As New HtmlBrowser
 
     Public Sub New()
         Text = "Report"
@@ -14,5 +14,26 @@ Public Class ShowHTMLRpt
         WebBrowser1.Dock = DockStyle.Fill
         Controls.Add(WebBrowser1)
     End Sub
+
+End Class
+
+''' <summary>
+''' Stand-in for the browser engine that Mono lacks here: without one, WebBrowser draws nothing and
+''' drops what DocumentText is given. This one hands the HTML on and keeps it as well.
+''' </summary>
+Public Class HtmlBrowser
+    Inherits WebBrowser
+
+    Private sHtml As String = ""
+
+    Public Shadows Property DocumentText As String
+        Get
+            Return sHtml
+        End Get
+        Set(ByVal value As String)
+            sHtml = value
+            MyBase.DocumentText = value
+        End Set
+    End Property
 
 End Class
