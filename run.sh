@@ -12,7 +12,7 @@ AS=""
 
 install_missing() {
     local missing=() p
-    for p in mono-devel libmono-system-windows-forms4.0-cil odbc-postgresql unixodbc xvfb xauth postgresql-15; do
+    for p in mono-devel libmono-system-windows-forms4.0-cil odbc-postgresql unixodbc xvfb xauth openbox postgresql-15; do
         dpkg -s "$p" >/dev/null 2>&1 || missing+=("$p")
     done
     if [ ${#missing[@]} -gt 0 ]; then
@@ -36,8 +36,10 @@ database() {
     for f in stubs/sqlserver.sql db/schema.sql db/data.sql; do $psql -d icupdtint -f "$f" >/dev/null; done
 }
 
+# Runs the command on the desktop, or where there is none on a virtual screen with a window manager,
+# which gives the window the keyboard focus as a desktop does.
 on_display() {
-    if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
+    if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" sh -c 'openbox >/dev/null 2>&1 & sleep 1; exec "$@"' sh "$@"; fi
 }
 
 case "$1" in

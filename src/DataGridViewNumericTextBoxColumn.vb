@@ -7,34 +7,25 @@ Public Class DataGridViewNumericTextBoxColumn
 
     Public Property AllowDecimal As Boolean
 
-    Public Sub New()
-        CellTemplate = New DataGridViewNumericTextBoxCell
+    Private WithEvents grid As DataGridView
+
+    Protected Overrides Sub OnDataGridViewChanged()
+        MyBase.OnDataGridViewChanged()
+        grid = DataGridView
     End Sub
 
-End Class
+    ' The grid may hand one editing control to cells of several columns, so the filter is taken off
+    ' and put back only when the cell being edited is this column's.
+    Private Sub grid_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles grid.EditingControlShowing
+        RemoveHandler e.Control.KeyPress, AddressOf EditingKeyPress
+        If grid.CurrentCell.OwningColumn Is Me Then AddHandler e.Control.KeyPress, AddressOf EditingKeyPress
+    End Sub
 
-Public Class DataGridViewNumericTextBoxCell
-    Inherits DataGridViewTextBoxCell
-
-    Public Overrides ReadOnly Property EditType As Type
-        Get
-            Return GetType(DataGridViewNumericTextBoxEditingControl)
-        End Get
-    End Property
-
-End Class
-
-Public Class DataGridViewNumericTextBoxEditingControl
-    Inherits DataGridViewTextBoxEditingControl
-
-    Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
-        Dim col As DataGridViewNumericTextBoxColumn = TryCast(EditingControlDataGridView.Columns(EditingControlDataGridView.CurrentCell.ColumnIndex), DataGridViewNumericTextBoxColumn)
-        If Char.IsDigit(e.KeyChar) Or Char.IsControl(e.KeyChar) Then
-        ElseIf e.KeyChar = "."c And col IsNot Nothing AndAlso col.AllowDecimal AndAlso Not Text.Remove(SelectionStart, SelectionLength).Contains(".") Then
-        Else
-            e.Handled = True
-        End If
-        MyBase.OnKeyPress(e)
+    Private Sub EditingKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        Dim box As TextBox = CType(sender, TextBox)
+        If Char.IsDigit(e.KeyChar) Or Char.IsControl(e.KeyChar) Then Exit Sub
+        If e.KeyChar = "."c And AllowDecimal AndAlso Not box.Text.Remove(box.SelectionStart, box.SelectionLength).Contains(".") Then Exit Sub
+        e.Handled = True
     End Sub
 
 End Class

@@ -65,10 +65,15 @@ Friend Module Harness
         Return Sub(f) AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
     End Function
 
+    ''' <summary>The first column of the last lookup list answered, and the file name the last save dialog suggested.</summary>
+    Friend LastList As New List(Of String)
+    Friend LastSuggested As String
+
     ''' <summary>Moves the lookup list to the row whose first column is value and presses Enter.</summary>
     Function Pick(ByVal value As String) As Action(Of Form)
         Return Sub(f)
                    Dim g As DataGridView = CType(f, frmHelp).dgvHelp
+                   LastList = g.Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells(0).Value)).ToList()
                    g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(r) Convert.ToString(r.Cells(0).Value) = value).Cells(0)
                    Press(f, Keys.Enter)
                End Sub
@@ -85,15 +90,36 @@ Friend Module Harness
         Return Sub(f)
                    Dim dlg As Object = f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.FlattenHierarchy).GetValue(f)
                    Dim fi As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dlg)
+                   LastSuggested = CType(fi("fileNameComboBox"), ComboBox).Text
                    CType(fi("fileNameComboBox"), ComboBox).Text = fileName
                    CType(fi("openSaveButton"), Button).PerformClick()
                End Sub
     End Function
 
-    ''' <summary>Sends the key to the control as the keyboard would, through its key preprocessing.</summary>
+    ''' <summary>Sends the key to the control as the message loop does: preprocessing, then its window procedure.</summary>
     Sub Press(ByVal c As Control, ByVal k As Keys)
         Dim m As Message = Message.Create(c.Handle, &H100, New IntPtr(CInt(k)), IntPtr.Zero)
-        c.PreProcessMessage(m)
+        If Not c.PreProcessMessage(m) Then Send(c, m)
+    End Sub
+
+    Private Sub Send(ByVal c As Control, ByVal m As Message)
+        GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {m})
+    End Sub
+
+    ''' <summary>Types the characters into the control.</summary>
+    Sub Type(ByVal c As Control, ByVal text As String)
+        For Each ch As Char In text
+            Send(c, Message.Create(c.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero))
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the middle of the grid cell with the left mouse button.</summary>
+    Sub ClickCell(ByVal g As DataGridView, ByVal row As Integer, ByVal col As String)
+        Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
+        Dim xy As New IntPtr((r.Top + r.Height \ 2) << 16 Or (r.Left + r.Width \ 2))
+        Send(g, Message.Create(g.Handle, &H201, New IntPtr(1), xy))
+        Send(g, Message.Create(g.Handle, &H202, IntPtr.Zero, xy))
         Application.DoEvents()
     End Sub
 

@@ -6,25 +6,51 @@ Public Class StartTests
             Assert.StartsWith("Inter Branch Transfer @ Sample Traders Ltd (" & Environment.UserName & ") Ver. ", f.Text)
             Assert.Equal("INT", f.vochtype.Text)
             Assert.Equal("", f.vochno.Text)
-            Assert.True(f.cmdNew.Enabled)
-            Assert.False(f.cmdEdt.Enabled)
+            Assert.Equal(0, f.DataGridView1.Rows.Count)
+            Assert.True(f.cmdNew.Enabled And f.cmdFind.Enabled)
+            Assert.False(f.cmdEdt.Enabled Or f.cmdDel.Enabled Or f.cmdPrnt.Enabled Or f.cmdSav.Enabled)
         End Using
     End Sub
 
     <Fact>
-    Sub CancelPostedVoucherRefused()
-        Using f As ICUpdtINT = OpenForm("260800001")
-            Dim seen = Answering(Sub() f.cmdDel.PerformClick(), Click("OK"))
-            Assert.Equal({"Cannot delete transactions in Posted Period"}, seen)
+    Sub LinkedVoucherOpensLoaded()
+        Using f As ICUpdtINT = OpenForm("260900001")
+            Assert.Equal(#9/15/2026#, f.vochdate.Value.Date)
+            Assert.Equal("2|City Branch|1|Main Branch", f.tobrancode.Text & "|" & f.tobrandesc.Text & "|" & f.fmbrancode.Text & "|" & f.fmbrandesc.Text)
+            Assert.Equal("1101001|Main Branch Current Account|1101002|City Branch Current Account", f.gltobranch.Text & "|" & f.gltobranch_desc.Text & "|" & f.glfmbranch.Text & "|" & f.glfmbranch_desc.Text)
+            Assert.Equal({"102", "103"}, f.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("itemcode").Value)))
+            Assert.True(f.cmdEdt.Enabled And f.cmdDel.Enabled And f.cmdPrnt.Enabled)
         End Using
     End Sub
 
     <Fact>
-    Sub FindLookup()
-        Using f As ICUpdtINT = OpenForm()
-            Dim seen = Answering(Sub() f.cmdFind.PerformClick(), Pick("260900001"))
-            Assert.Equal("260900001", f.vochno.Text)
-            Assert.Equal(2, f.DataGridView1.Rows.Count)
+    Sub CloseAndBothExitItemsCloseTheWindow()
+        For i As Integer = 0 To 2
+            Dim f As ICUpdtINT = OpenForm()
+            Dim items As ToolStripItem() = {f.cmdExt, f.ExitToolStripMenuItem, f.ExitToolStripMenuItem2}
+            items(i).PerformClick()
+            Application.DoEvents()
+            Assert.True(f.IsDisposed)
+        Next
+    End Sub
+
+    ' Enter is turned into Tab through SendKeys, which a modal message loop delivers.
+    <Fact>
+    Sub EnterMovesToNextField()
+        SetSession(New String() {})
+        Using f As New ICUpdtINT
+            Dim moved As String = ""
+            Dim steps As New Queue(Of Action)({Sub() f.cmdNew.PerformClick(),
+                                               Sub() f.tobrancode.Focus(),
+                                               Sub() Press(f.tobrancode, Keys.Enter),
+                                               Sub() moved = f.ActiveControl.Name,
+                                               Sub() f.Close()})
+            Dim t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub() If steps.Count > 0 Then steps.Dequeue()()
+            t.Start()
+            f.ShowDialog()
+            t.Stop()
+            Assert.Equal("fmbrancode", moved)
         End Using
     End Sub
 
