@@ -93,7 +93,7 @@ Module modCommon
 
     ''' <summary>True when the date lies in the company's open year, adsetup's yearstrt to yearend.</summary>
     Function ChckPerd(ByVal dDate As Date) As Boolean
-        Return getdata(dsnCompType, dsnCompStr, "select compname from adsetup where yearstrt<=? and yearend>=?", dDate.Date, dDate.Date).Rows.Count > 0
+        Return getdata(dsnCompType, dsnCompStr, "select 1 from adsetup where yearstrt<=? and yearend>=?", dDate.Date, dDate.Date).Rows.Count > 0
     End Function
 
     ''' <summary>
