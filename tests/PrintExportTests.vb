@@ -29,6 +29,21 @@ Public Class PrintExportTests
     End Sub
 
     <Fact>
+    Sub ExportQuotesCommasAndQuotesAndSkipsHiddenColumns()
+        Dim file As String = IO.Path.GetTempFileName()
+        Using g As New DataGridView With {.AllowUserToAddRows = False}
+            g.Columns.Add("a", "Item, code")
+            g.Columns.Add("b", "Hidden")
+            g.Columns.Add("c", "Note")
+            g.Columns("b").Visible = False
+            g.Rows.Add("1", "x", "say ""hi""")
+            ExportToCsV(g, file)
+        End Using
+        Assert.Equal({"""Item, code"",Note", "1,""say """"hi"""""""}, IO.File.ReadAllLines(file))
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Sub ExportOfAnEmptyGridRefused()
         Using f As ICUpdtINT = OpenForm()
             Assert.Equal({"No Data Exist to Export!"}, Answering(Sub() f.CompanyProfileToolStripMenuItem.PerformClick(), Click("OK")))

@@ -13,6 +13,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Sub ButtonsFollowTheRights()
+        SetSession(New String() {"260900001"})
+        sAccess = "1101"
+        Using f As New ICUpdtINT
+            f.Show()
+            Assert.True(f.cmdNew.Enabled And f.cmdEdt.Enabled And f.cmdPrnt.Enabled)
+            Assert.False(f.cmdDel.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Sub LinkedVoucherOpensLoaded()
         Using f As ICUpdtINT = OpenForm("260900001")
             Assert.Equal(#9/15/2026#, f.vochdate.Value.Date)
