@@ -1,6 +1,6 @@
 #!/bin/bash
 # ./run.sh test              build everything and run the tests against a freshly loaded sample database
-# ./run.sh start [voucher]   build and start the program against the sample database
+# ./run.sh start [voucher]   build and start the program against the database, loading the sample data only once
 set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
@@ -21,7 +21,8 @@ install_missing() {
     fi
 }
 
-# Starts PostgreSQL on 127.0.0.1 at the config's port and loads the dialect stand-in, schema and sample data afresh.
+# Starts PostgreSQL on 127.0.0.1 at the config's port and loads the dialect stand-in, schema and sample data afresh;
+# with "keep", loads them only where the database does not exist yet and otherwise keeps its data.
 database() {
     if [ ! -s "$PGDIR/PG_VERSION" ]; then
         mkdir -p "$PGDIR"
@@ -32,6 +33,7 @@ database() {
         $AS $PGBIN/pg_ctl -D "$PGDIR" -l "$PGDIR/server.log" -w -o "-c listen_addresses=127.0.0.1 -p $PORT -k /tmp" start >/dev/null
     fi
     local psql="env PGOPTIONS=-cclient_min_messages=warning psql -q -h 127.0.0.1 -p $PORT -U postgres -v ON_ERROR_STOP=1"
+    [ "$1" = keep ] && [ -n "$($psql -d postgres -tAc "select 1 from pg_database where datname = 'icupdtint'")" ] && return
     $psql -d postgres -c "drop database if exists icupdtint" -c "create database icupdtint"
     for f in stubs/sqlserver.sql db/schema.sql db/data.sql; do $psql -d icupdtint -f "$f" >/dev/null; done
 }
@@ -53,7 +55,7 @@ case "$1" in
     start)
         shift
         install_missing
-        database
+        database keep
         dotnet build src/ICUPDTINT.vbproj -nologo -v q
         on_display mono src/bin/Debug/net48/ICUPDTINT.exe "$@"
         ;;
