@@ -104,7 +104,7 @@ Partial Public Class ICUpdtINT
             AddMode = VariantType.Empty
             If Len(Trim(vochno.Text)) <> 0 Then
                 mQuery = "select a.* "
-                mQuery = mQuery & "from glmast a "
+                mQuery = mQuery & "from glmast" & sYearTag & " a "
                 mQuery = mQuery & "where a.vochtype='" & Replace(Trim(vochtype.Text), "'", "''") & "' and a.vochno='" & Replace(Trim(vochno.Text), "'", "''") & "' "
                 mQuery = mQuery & "order by a.brancode,a.vochtype,a.vochno "
                 Dim drDocu1 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
@@ -147,7 +147,7 @@ Partial Public Class ICUpdtINT
             Else
                 If Len(Trim(vochno.Text)) <> 0 Then
                     mQuery = "select a.* "
-                    mQuery = mQuery & "from glmast a "
+                    mQuery = mQuery & "from glmast" & sYearTag & " a "
                     mQuery = mQuery & "where a.vochtype='" & Replace(Trim(vochtype.Text), "'", "''") & "' and a.vochno='" & Replace(Trim(vochno.Text), "'", "''") & "' "
                     mQuery = mQuery & "order by a.brancode,a.vochtype,a.vochno "
                     Dim drDocu1 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
@@ -348,13 +348,13 @@ Partial Public Class ICUpdtINT
                 mQuery = "Update gltran" & sYearTag & " set "
                 mQuery = mQuery & "iscancel=1 "
                 mQuery = mQuery & "Where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno='" & Replace(vochno.Text, "'", "''") & "' "
-                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                If Len(Trim(mErrMessage)) <= 0 Then mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 mQuery = "Update gltranlink" & sYearTag & " set "
                 mQuery = mQuery & "iscancel=1 "
                 mQuery = mQuery & "Where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno='" & Replace(vochno.Text, "'", "''") & "' "
-                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
-                ' The glmast header is marked cancelled last, and only when the update just before
-                ' it returned no message. Each exec_sql result replaces mErrMessage.
+                If Len(Trim(mErrMessage)) <= 0 Then mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                ' The glmast header is marked cancelled last, and only when every update before it
+                ' returned no message. An update runs only while none before it has failed.
                 If Len(Trim(mErrMessage)) <= 0 Then
                     mQuery = "Update glmast" & sYearTag & " set "
                     mQuery = mQuery & "iscancel=1,"

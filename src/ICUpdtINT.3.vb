@@ -70,10 +70,10 @@ Partial Public Class ICUpdtINT
 
             mtranSql = "select max(vochno) as MaxVochno "
             mtranSql = mtranSql & "from glmast" & sYearTag & " "
-            mtranSql = mtranSql & "where vochtype='" & Me.vochtype.Text & "' "
+            mtranSql = mtranSql & "where vochtype=? "
             mtranSql = mtranSql & "and left(vochno,4)='" & Format(mdate, "yyMM") & "' "
 
-            Dim ntrantab As DataTable = getdata(dsnCompType, dsnCompStr, mtranSql)
+            Dim ntrantab As DataTable = getdata(dsnCompType, dsnCompStr, mtranSql, Me.vochtype.Text)
             If ntrantab.Rows.Count >= 1 Then
                 If IsDBNull(ntrantab.Rows(0).Item("MaxVochno")) = True Then
                     vochno.Text = Format(mdate, "yyMM") & "00001"
@@ -85,20 +85,20 @@ Partial Public Class ICUpdtINT
             End If
         End If
 
-        mQuery = "brancode=" & Val(fmbrancode.Text) & " and vochtype='" & Trim(vochtype.Text) & "' "
-        mQuery = mQuery & "and vochno='" & Trim(vochno.Text) & "' "
+        mQuery = "brancode=" & Val(fmbrancode.Text) & " and vochtype=? "
+        mQuery = mQuery & "and vochno=? "
 
-        Dim neditmode As Boolean = check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag & "", mQuery)
+        Dim neditmode As Boolean = check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag & "", mQuery, Trim(vochtype.Text), Trim(vochno.Text))
         If neditmode = True Then
 
         Else
             mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,vochdate,iscancel,cancuser,cancdttm,entruser,entrdttm) "
-            mQuery = mQuery & "Values(" & Val(fmbrancode.Text) & ",'" & vochtype.Text & "',"
-            mQuery = mQuery & "'" & vochno.Text & "','" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
-            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+            mQuery = mQuery & "Values(" & Val(fmbrancode.Text) & ",?,"
+            mQuery = mQuery & "?,'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "0,'','',?,'" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text, sUserId)
             If Len(Trim(mErrMessage)) <= 0 Then
                 CurRec = VariantType.Null
             Else
@@ -112,16 +112,16 @@ Partial Public Class ICUpdtINT
             mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
             mQuery = mQuery & "tobrancode=" & Val(tobrancode.Text) & ","
             mQuery = mQuery & "fmbrancode=" & Val(fmbrancode.Text) & ","
-            mQuery = mQuery & "corrcode='" & Me.glfmbranch.Text & "',"
+            mQuery = mQuery & "corrcode=?,"
             mQuery = mQuery & "corrdesc='" & Replace(Me.glfmbranch_desc.Text, "'", "''") & "',"
             mQuery = mQuery & "prtyname='" & Replace(Me.glfmbranch_desc.Text, "'", "''") & "',"
-            mQuery = mQuery & "glfmbranch='" & Me.glfmbranch.Text & "',"
-            mQuery = mQuery & "gltobranch='" & Me.gltobranch.Text & "',"
+            mQuery = mQuery & "glfmbranch=?,"
+            mQuery = mQuery & "gltobranch=?,"
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
-            mQuery = mQuery & "updtuser='" & sUserId & "',"
-            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
-            mQuery = mQuery & "where brancode=" & Val(fmbrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "updtuser=?,"
+            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
+            mQuery = mQuery & "where brancode=" & Val(fmbrancode.Text) & " and vochtype=? and vochno=? "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, Me.glfmbranch.Text, Me.glfmbranch.Text, Me.gltobranch.Text, sUserId, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -131,8 +131,8 @@ Partial Public Class ICUpdtINT
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "update ictran" & sYearTag & " set iscancel=1 Where brancode=" & Val(fmbrancode.Text) & " and "
-            mQuery = mQuery & "vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "vochtype=? and vochno=? "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -143,6 +143,7 @@ Partial Public Class ICUpdtINT
         mLocacode = Val(getitem(dsnCompType, dsnCompStr, "select isnull(locacode,0) from icloca where brancode=" & Val(fmbrancode.Text) & ""))
         mFmLocacode = Val(getitem(dsnCompType, dsnCompStr, "select isnull(locacode,0) from icloca where brancode=" & Val(tobrancode.Text) & ""))
         Dim MergeSql As String = ""
+        Dim MergeArgs As New List(Of Object)
 
 
         maccrual = 0
@@ -171,14 +172,15 @@ Partial Public Class ICUpdtINT
 
                 mtranno = mtranno + 1
 
-                MergeSql = MergeSql & "Insert Into ictran(brancode,vochtype,vochno,tranno,"
+                MergeSql = MergeSql & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
                 MergeSql = MergeSql & "vochdate,locacode,itemcode,itemdesc,pkngunit,"
                 MergeSql = MergeSql & "qty,rate,amount,discpct,discamnt,staxpct,staxamnt,netamnt,"
                 MergeSql = MergeSql & "commpct,commamnt,"
                 MergeSql = MergeSql & "stcktran,calccost,costqty,costrate,costamnt,"
                 MergeSql = MergeSql & "drcrtype,drcrsign,drqty,dramount,crqty,cramount,"
                 MergeSql = MergeSql & "iscancel) "
-                MergeSql = MergeSql & "Values(" & Val(fmbrancode.Text) & ",'" & vochtype.Text & "','" & vochno.Text & "'," & mtranno & ","
+                MergeSql = MergeSql & "Values(" & Val(fmbrancode.Text) & ",?,?," & mtranno & ","
+                MergeArgs.AddRange({vochtype.Text, vochno.Text})
                 MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
                 MergeSql = MergeSql & "" & mLocacode & ","
                 If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) = True Then
@@ -279,12 +281,12 @@ Partial Public Class ICUpdtINT
             If Len(MergeSql) > 0 Then
                 Dim mInsParam As String = ""
 
-                mInsParam = exec_sql(dsnCompType, dsnCompStr, MergeSql)
+                mInsParam = exec_sql(dsnCompType, dsnCompStr, MergeSql, MergeArgs.ToArray())
                 If Len(Trim(mInsParam)) > 0 Then
 
-                    mQuery = "update ictran set iscancel=0 "
-                    mQuery = mQuery & "Where brancode=" & Val(fmbrancode.Text) & " and  vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                    mQuery = "update ictran" & sYearTag & " set iscancel=0 "
+                    mQuery = mQuery & "Where brancode=" & Val(fmbrancode.Text) & " and  vochtype=? and vochno=? "
+                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                     If Len(Trim(mErrMessage)) > 0 Then
                         MsgBox(mQuery & " - " & mErrMessage)
                         Exit Sub
@@ -300,22 +302,22 @@ Partial Public Class ICUpdtINT
         End If
 
         If Len(Trim(mErrMessage)) <= 0 Then
-            mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and brancode=" & Val(fmbrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and brancode=" & Val(fmbrancode.Text) & " and vochtype=? and vochno=? "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
             End If
         End If
         mQuery = "update gltran" & sYearTag & " set iscancel=1 where brancode=" & Val(fmbrancode.Text) & " and "
-        mQuery = mQuery & "vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+        mQuery = mQuery & "vochtype=? and vochno=? "
+        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
         If Len(Trim(mErrMessage)) <> 0 Then
             MsgBox(mErrMessage & " - " & mQuery)
         Else
             mQuery = "update gltranlink" & sYearTag & " set iscancel=1 where "
-            mQuery = mQuery & "brancode=" & Val(fmbrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "brancode=" & Val(fmbrancode.Text) & " and vochtype=? and vochno=? "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) <> 0 Then
                 MsgBox(mErrMessage & " - " & mQuery)
             Else
@@ -332,35 +334,35 @@ Partial Public Class ICUpdtINT
                 mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode) "
                 mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode) "
                 mQuery = mQuery & "where (b.iscancel is null or b.iscancel<=0) "
-                mQuery = mQuery & "and b.brancode=" & Val(fmbrancode.Text) & " and b.vochtype='" & vochtype.Text & "' and b.vochno='" & vochno.Text & "' "
-                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                mQuery = mQuery & "and b.brancode=" & Val(fmbrancode.Text) & " and b.vochtype=? and b.vochno=? "
+                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                 If Len(Trim(mErrMessage)) <> 0 Then
                     MsgBox(mErrMessage & " - " & mQuery)
                 Else
-                    mQuery = "delete from gltran" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(fmbrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                    mQuery = "delete from gltran" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(fmbrancode.Text) & " and vochtype=? and vochno=? "
+                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                     If Len(Trim(mErrMessage)) <> 0 Then
                         MsgBox(mErrMessage & " - " & mQuery)
                     Else
-                        mQuery = "delete from gltranlink" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(fmbrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                        mQuery = "delete from gltranlink" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(fmbrancode.Text) & " and vochtype=? and vochno=? "
+                        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                         If Len(Trim(mErrMessage)) <> 0 Then
                             MsgBox(mErrMessage & " - " & mQuery)
                         Else
-                            mQuery = "brancode=" & Val(tobrancode.Text) & " and vochtype='" & Trim(vochtype.Text) & "' "
-                            mQuery = mQuery & "and vochno='" & Trim(vochno.Text) & "' "
+                            mQuery = "brancode=" & Val(tobrancode.Text) & " and vochtype=? "
+                            mQuery = mQuery & "and vochno=? "
 
-                            neditmode = check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag & "", mQuery)
+                            neditmode = check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag & "", mQuery, Trim(vochtype.Text), Trim(vochno.Text))
                             If neditmode = True Then
 
                             Else
                                 mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,iscancel,cancuser,cancdttm,entruser,entrdttm) "
-                                mQuery = mQuery & "Values(" & Val(tobrancode.Text) & ",'" & vochtype.Text & "',"
-                                mQuery = mQuery & "'" & vochno.Text & "',"
-                                mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+                                mQuery = mQuery & "Values(" & Val(tobrancode.Text) & ",?,"
+                                mQuery = mQuery & "?,"
+                                mQuery = mQuery & "0,'','',?,'" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
                                 mQuery = mQuery & ")"
 
-                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text, sUserId)
                                 If Len(Trim(mErrMessage)) <= 0 Then
                                     CurRec = VariantType.Null
                                 Else
@@ -374,16 +376,16 @@ Partial Public Class ICUpdtINT
                                 mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
                                 mQuery = mQuery & "tobrancode=" & Val(tobrancode.Text) & ","
                                 mQuery = mQuery & "fmbrancode=" & Val(fmbrancode.Text) & ","
-                                mQuery = mQuery & "corrcode='" & Me.gltobranch.Text & "',"
+                                mQuery = mQuery & "corrcode=?,"
                                 mQuery = mQuery & "corrdesc='" & Replace(Me.gltobranch_desc.Text, "'", "''") & "',"
                                 mQuery = mQuery & "prtyname='" & Replace(Me.gltobranch_desc.Text, "'", "''") & "',"
-                                mQuery = mQuery & "glfmbranch='" & Me.glfmbranch.Text & "',"
-                                mQuery = mQuery & "gltobranch='" & Me.gltobranch.Text & "',"
+                                mQuery = mQuery & "glfmbranch=?,"
+                                mQuery = mQuery & "gltobranch=?,"
                                 mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
-                                mQuery = mQuery & "updtuser='" & sUserId & "',"
-                                mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
-                                mQuery = mQuery & "where brancode=" & Val(tobrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                mQuery = mQuery & "updtuser=?,"
+                                mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
+                                mQuery = mQuery & "where brancode=" & Val(tobrancode.Text) & " and vochtype=? and vochno=? "
+                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, Me.gltobranch.Text, Me.glfmbranch.Text, Me.gltobranch.Text, sUserId, vochtype.Text, vochno.Text)
                                 If Len(Trim(mErrMessage)) > 0 Then
                                     MsgBox(mErrMessage)
                                     Exit Sub
@@ -393,8 +395,8 @@ Partial Public Class ICUpdtINT
 
                             If Len(Trim(mErrMessage)) <= 0 Then
                                 mQuery = "update ictran" & sYearTag & " set iscancel=1 Where brancode=" & Val(tobrancode.Text) & " and "
-                                mQuery = mQuery & "vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                mQuery = mQuery & "vochtype=? and vochno=? "
+                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                 If Len(Trim(mErrMessage)) > 0 Then
                                     MsgBox(mErrMessage)
                                     Exit Sub
@@ -402,6 +404,7 @@ Partial Public Class ICUpdtINT
                             End If
 
                             MergeSql = ""
+                            MergeArgs.Clear()
                             If Len(Trim(mErrMessage)) <= 0 Then
                                 mtranno = 0
 
@@ -417,14 +420,15 @@ Partial Public Class ICUpdtINT
 
                                     If Val(DataGridView1.Rows(i).Cells("itemcode").Value) <> 0 And mQty <> 0 Then
                                         mtranno = mtranno + 1
-                                        MergeSql = MergeSql & "Insert Into ictran(brancode,vochtype,vochno,tranno,"
+                                        MergeSql = MergeSql & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
                                         MergeSql = MergeSql & "vochdate,locacode,itemcode,itemdesc,"
                                         MergeSql = MergeSql & "qty,rate,amount,discpct,discamnt,staxpct,staxamnt,netamnt,"
                                         MergeSql = MergeSql & "commpct,commamnt,"
                                         MergeSql = MergeSql & "stcktran,calccost,costqty,costrate,costamnt,"
                                         MergeSql = MergeSql & "drcrtype,drcrsign,drqty,dramount,crqty,cramount,"
                                         MergeSql = MergeSql & "iscancel) "
-                                        MergeSql = MergeSql & "Values(" & Val(tobrancode.Text) & ",'" & vochtype.Text & "','" & vochno.Text & "'," & mtranno & ","
+                                        MergeSql = MergeSql & "Values(" & Val(tobrancode.Text) & ",?,?," & mtranno & ","
+                                        MergeArgs.AddRange({vochtype.Text, vochno.Text})
                                         MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
                                         MergeSql = MergeSql & "" & mFmLocacode & ","
                                         If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) = True Then
@@ -505,12 +509,12 @@ Partial Public Class ICUpdtINT
                                 If Len(MergeSql) > 0 Then
                                     Dim mInsParam As String = ""
 
-                                    mInsParam = exec_sql(dsnCompType, dsnCompStr, MergeSql)
+                                    mInsParam = exec_sql(dsnCompType, dsnCompStr, MergeSql, MergeArgs.ToArray())
                                     If Len(Trim(mInsParam)) > 0 Then
 
-                                        mQuery = "update ictran set iscancel=0 "
-                                        mQuery = mQuery & "Where brancode=" & Val(tobrancode.Text) & " and  vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                        mQuery = "update ictran" & sYearTag & " set iscancel=0 "
+                                        mQuery = mQuery & "Where brancode=" & Val(tobrancode.Text) & " and  vochtype=? and vochno=? "
+                                        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                         If Len(Trim(mErrMessage)) > 0 Then
                                             MsgBox(mQuery & " - " & mErrMessage)
                                             Exit Sub
@@ -526,16 +530,16 @@ Partial Public Class ICUpdtINT
                             End If
 
                             If Len(Trim(mErrMessage)) <= 0 Then
-                                mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and brancode=" & Val(tobrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and brancode=" & Val(tobrancode.Text) & " and vochtype=? and vochno=? "
+                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                 If Len(Trim(mErrMessage)) > 0 Then
                                     MsgBox(mErrMessage)
                                     Exit Sub
                                 End If
                             End If
                             If Len(Trim(mErrMessage)) <= 0 Then
-                                mQuery = "update ictran" & sYearTag & " set commamnt2=0,amtbcomm2=(amount-isnull(discamnt,0))+isnull(staxamnt,0),netamnt=(amount-isnull(discamnt,0))+isnull(staxamnt,0) Where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(fmbrancode.Text) & " "
-                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                mQuery = "update ictran" & sYearTag & " set commamnt2=0,amtbcomm2=(amount-isnull(discamnt,0))+isnull(staxamnt,0),netamnt=(amount-isnull(discamnt,0))+isnull(staxamnt,0) Where vochtype=? and vochno=? and brancode=" & Val(fmbrancode.Text) & " "
+                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                 If Len(Trim(mErrMessage)) > 0 Then
                                     MsgBox(mErrMessage)
                                     Exit Sub
@@ -543,14 +547,14 @@ Partial Public Class ICUpdtINT
                             End If
 
                             mQuery = "update gltran" & sYearTag & " set iscancel=1 where brancode=" & Val(tobrancode.Text) & " and "
-                            mQuery = mQuery & "vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                            mQuery = mQuery & "vochtype=? and vochno=? "
+                            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                             If Len(Trim(mErrMessage)) <> 0 Then
                                 MsgBox(mErrMessage & " - " & mQuery)
                             Else
                                 mQuery = "update gltranlink" & sYearTag & " set iscancel=1 where "
-                                mQuery = mQuery & "brancode=" & Val(tobrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                mQuery = mQuery & "brancode=" & Val(tobrancode.Text) & " and vochtype=? and vochno=? "
+                                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                 If Len(Trim(mErrMessage)) <> 0 Then
                                     MsgBox(mErrMessage & " - " & mQuery)
                                 Else
@@ -567,18 +571,18 @@ Partial Public Class ICUpdtINT
                                     mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode) "
                                     mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode) "
                                     mQuery = mQuery & "where (b.iscancel is null or b.iscancel<=0) "
-                                    mQuery = mQuery & "and b.brancode=" & Val(tobrancode.Text) & " and b.vochtype='" & vochtype.Text & "' and b.vochno='" & vochno.Text & "' "
-                                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                    mQuery = mQuery & "and b.brancode=" & Val(tobrancode.Text) & " and b.vochtype=? and b.vochno=? "
+                                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                     If Len(Trim(mErrMessage)) <> 0 Then
                                         MsgBox(mErrMessage & " - " & mQuery)
                                     Else
-                                        mQuery = "delete from gltran" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(tobrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                        mQuery = "delete from gltran" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(tobrancode.Text) & " and vochtype=? and vochno=? "
+                                        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                         If Len(Trim(mErrMessage)) <> 0 Then
                                             MsgBox(mErrMessage & " - " & mQuery)
                                         Else
-                                            mQuery = "delete from gltranlink" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(tobrancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                                            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                                            mQuery = "delete from gltranlink" & sYearTag & " where (iscancel is not null and iscancel>=1) and brancode=" & Val(tobrancode.Text) & " and vochtype=? and vochno=? "
+                                            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                                             If Len(Trim(mErrMessage)) <> 0 Then
                                                 MsgBox(mErrMessage & " - " & mQuery)
                                             Else

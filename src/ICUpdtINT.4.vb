@@ -336,11 +336,11 @@ Partial Public Class ICUpdtINT
         Call SetupGridView()
         If Len(Trim(vochno.Text)) = 0 Then Exit Sub
         mQuery = "select a.*,b.locadesc,c.itemdesc,c.refitemcode "
-        mQuery = mQuery & "from ((ictran a "
+        mQuery = mQuery & "from ((ictran" & sYearTag & " a "
         mQuery = mQuery & "left join icloca b on b.brancode=a.brancode and b.locacode=a.locacode) "
         ' The reference code and description come from the item master, not from the voucher line.
         ' A line whose item is missing from icitems shows a blank description.
-        mQuery = mQuery & "left join icitems c on c.itemcode=a.itemcode) "
+        mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=a.itemcode) "
         ' Val turns non-numeric branch text into 0, and leading digits are kept, so "12ab" gives
         ' 12.
         mQuery = mQuery & "where a.brancode=" & Val(fmbrancode.Text) & " "

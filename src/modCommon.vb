@@ -75,10 +75,10 @@ Module modCommon
         Return Convert.ToString(dt.Rows(0)(0))
     End Function
 
-    ''' <summary>Runs the statements; "" when they succeed, else the error text.</summary>
-    Function exec_sql(ByVal sType As String, ByVal sConn As String, ByVal sSql As String) As String
+    ''' <summary>Runs the statements with the values bound to their ? markers; "" when they succeed, else the error text.</summary>
+    Function exec_sql(ByVal sType As String, ByVal sConn As String, ByVal sSql As String, ByVal ParamArray aValues() As Object) As String
         Try
-            Using cmd As Common.DbCommand = NewCommand(sType, sConn, sSql, New Object() {}), cn As Common.DbConnection = cmd.Connection
+            Using cmd As Common.DbCommand = NewCommand(sType, sConn, sSql, aValues), cn As Common.DbConnection = cmd.Connection
                 cmd.ExecuteNonQuery()
             End Using
             Return ""
@@ -87,8 +87,8 @@ Module modCommon
         End Try
     End Function
 
-    Function check_tranexist(ByVal sType As String, ByVal sConn As String, ByVal sTable As String, ByVal sCond As String) As Boolean
-        Return getdata(sType, sConn, "select 1 from " & sTable & " where " & sCond).Rows.Count > 0
+    Function check_tranexist(ByVal sType As String, ByVal sConn As String, ByVal sTable As String, ByVal sCond As String, ByVal ParamArray aValues() As Object) As Boolean
+        Return getdata(sType, sConn, "select 1 from " & sTable & " where " & sCond, aValues).Rows.Count > 0
     End Function
 
     ''' <summary>True when the date lies in the company's open year, adsetup's yearstrt to yearend.</summary>

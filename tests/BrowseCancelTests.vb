@@ -36,6 +36,21 @@ Public Class BrowseCancelTests
     End Sub
 
     <Fact>
+    Sub CancelStopsAtAFailedUpdate()
+        Using f As ICUpdtINT = OpenForm()
+            Dim no As String = SaveNew(f, {"101", "1"})
+            ' The stock lines' update fails; the ledger updates after it would succeed.
+            exec_sql(dsnCompType, dsnCompStr, "alter table ictran rename to ictran_away")
+            Try
+                Assert.StartsWith("Cancellation Failed", Answering(Sub() f.cmdDel.PerformClick(), Click("Yes"), Click("OK"))(1))
+            Finally
+                exec_sql(dsnCompType, dsnCompStr, "alter table ictran_away rename to ictran")
+            End Try
+            Assert.Equal("0,0,0", Cancelled(no))
+        End Using
+    End Sub
+
+    <Fact>
     Sub CancelDeclinedLeavesTheVoucher()
         Using f As ICUpdtINT = OpenForm()
             Dim no As String = SaveNew(f, {"101", "1"})

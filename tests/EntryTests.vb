@@ -1,7 +1,7 @@
 Public Class EntryTests
 
-    Private Shared Function Lines(ByVal vochno As String) As String()
-        Return Query("select brancode,itemcode,qty,drcrtype from ictran where vochtype='INT' and vochno=? order by brancode,tranno", vochno).Rows.Cast(Of DataRow).
+    Private Shared Function Lines(ByVal vochno As String, Optional ByVal tag As String = "") As String()
+        Return Query("select brancode,itemcode,qty,drcrtype from ictran" & tag & " where vochtype='INT' and vochno=? and iscancel=0 order by brancode,tranno", vochno).Rows.Cast(Of DataRow).
             Select(Function(r) CStr(r("brancode") & ":" & r("itemcode") & ":" & CDbl(r("qty")) & ":" & r("drcrtype"))).ToArray()
     End Function
 
@@ -37,10 +37,32 @@ Public Class EntryTests
             f.cmdEdt.PerformClick()
             SetCell(f, 0, "qty", "3")
             AddRow(f, "102", "1")
+            f.glfmbranch.Text = "11'02"
             Assert.Empty(Answering(Sub() f.cmdSav.PerformClick()))
             Assert.Equal(no, f.vochno.Text)
             Assert.Equal({"1:101:3:C", "1:102:1:C", "2:101:3:D", "2:102:1:D"}, Lines(no))
             Assert.Equal(4, Query("select * from gltranlink where vochno=?", no).Rows.Count)
+            Assert.Equal("11'02", Query("select glfmbranch from glmast where brancode=1 and vochno=?", no).Rows(0)(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub YearTaggedTablesHoldTheVoucher()
+        Using f As ICUpdtINT = OpenForm()
+            sYearTag = "y27"
+            exec_sql(dsnCompType, dsnCompStr, String.Join(";", {"glmast", "ictran", "gltran", "gltranlink", "glaccts", "icitems", "icitemctrl"}.Select(Function(t) "drop table if exists " & t & "y27;create table " & t & "y27 as select * from " & t)))
+            Dim no As String = SaveNew(f, {"101", "2"})
+            Assert.Equal({"1:101:2:C", "2:101:2:D"}, Lines(no, "y27"))
+            Assert.Equal(1, f.DataGridView1.Rows.Count)
+            ' A line too large to store: the old lines stay in force.
+            f.cmdEdt.PerformClick()
+            AddRow(f, "102", "1000000000000000")
+            Assert.Single(Answering(Sub() f.cmdSav.PerformClick(), Click("OK")))
+            Assert.Equal({"1:101:2:C", "2:101:2:D"}, Lines(no, "y27"))
+            f.cmdRev.PerformClick()
+            Answering(Sub() f.cmdDel.PerformClick(), Click("Yes"), Click("OK"))
+            Answering(Sub() f.cmdFind.PerformClick(), Pick(no))
+            Assert.True(f.isCancel.Visible)
         End Using
     End Sub
 
