@@ -76,9 +76,9 @@ Partial Public Class ICUpdtINT
             End If
         End If
         If Len(Trim(gltobranch.Text)) <> 0 And gltobranch_desc.Text = "" And AddMode >= 1 Then
-                MsgBox("Invalid Code, Please re-enter correct one!")
-                gltobranch.Focus()
-            End If
+            MsgBox("Invalid Code, Please re-enter correct one!")
+            gltobranch.Focus()
+        End If
         Exit Sub
 
     End Sub
@@ -114,9 +114,9 @@ Partial Public Class ICUpdtINT
 
         End If
         If Len(Trim(glfmbranch.Text)) <> 0 And glfmbranch_desc.Text = "" And AddMode >= 1 Then
-                MsgBox("Invalid Code, Please re-enter correct one!")
-                glfmbranch.Focus()
-            End If
+            MsgBox("Invalid Code, Please re-enter correct one!")
+            glfmbranch.Focus()
+        End If
 
 
         Exit Sub
