@@ -265,7 +265,7 @@ Partial Public Class ICUpdtINT
             ' be copied.
             cmdEdt.Enabled = AlowEdt And CurRec > 0 And (isCancel.Visible = False)
             cmdDel.Enabled = AlowDel And CurRec > 0 And (isCancel.Visible = False)
-            cmdPrnt.Enabled = (CurRec > 0 And (isCancel.Visible = False))
+            cmdPrnt.Enabled = AlowPrnt And CurRec > 0 And (isCancel.Visible = False)
             cmdCopy.Enabled = CurRec > 0
             cmdSav.Enabled = False
             cmdRev.Enabled = False
