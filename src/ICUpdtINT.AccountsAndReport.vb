@@ -1,4 +1,3 @@
-Imports MySql.Data.MySqlClient
 Imports System.Text
 Partial Public Class ICUpdtINT
     Inherits System.Windows.Forms.Form

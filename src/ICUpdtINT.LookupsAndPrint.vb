@@ -1,7 +1,3 @@
-Imports System.Data
-Imports MySql.Data.MySqlClient
-Imports iTextSharp.text
-Imports iTextSharp.text.pdf
 Imports System.Math
 Partial Public Class ICUpdtINT
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,3 @@
-Imports System.Data
-Imports System.Data.OleDb
-Imports MySql.Data.MySqlClient
-
 Partial Public Class ICUpdtINT
     Inherits System.Windows.Forms.Form
 

@@ -1,15 +1,3 @@
-Imports System
-Imports System.Data
-Imports System.Data.OleDb
-Imports MySql.Data.MySqlClient
-Imports System.Data.SqlClient
-Imports System.Drawing.Printing
-Imports System.Data.Odbc
-Imports App = Microsoft.VisualBasic.Strings
-Imports iTextSharp
-Imports iTextSharp.text
-Imports iTextSharp.text.pdf
-Imports iTextSharp.text.xml
 Partial Public Class ICUpdtINT
     Inherits System.Windows.Forms.Form
 

@@ -1,8 +1,3 @@
-Imports MySql.Data
-Imports MySql.Data.MySqlClient
-Imports iTextSharp.text
-Imports iTextSharp.text.pdf
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class ICUpdtINT
     Inherits System.Windows.Forms.Form
