@@ -4,7 +4,7 @@ Partial Public Class ICUpdtINT
 
 #Region "Misc Functions"
 
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         ' Export is refused when the grid has no rows.
         If DataGridView1.Rows.Count <= 0 Then
             MsgBox("No Data Exist to Export!")
@@ -17,7 +17,7 @@ Partial Public Class ICUpdtINT
         ExpFile.FileName = Trim(Me.Name) & ".xls"
 
         If ExpFile.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ExportToCsV(DataGridView1, ExpFile.FileName)
+            ExportToCsv(DataGridView1, ExpFile.FileName)
         End If
     End Sub
 
@@ -56,7 +56,7 @@ Partial Public Class ICUpdtINT
         End If
     End Sub
     Private Sub gltobranch_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles gltobranch.LostFocus
-        Dim lReader As DataTable
+        Dim dt As DataTable
         ' Cleared first so that a blank code, or one with no matching account, leaves no old
         ' description behind.
         gltobranch_desc.Text = ""
@@ -65,13 +65,13 @@ Partial Public Class ICUpdtINT
             ' branch code into 0. Doubling single quotes keeps a quote typed in the code from
             ' closing the SQL string literal, e.g. O'NEIL becomes O''NEIL.
             mQuery = "Select * from glaccts" & sYearTag & " where brancode=" & Val(tobrancode.Text) & " and acctcode='" & Replace(gltobranch.Text, "'", "''") & "' "
-            lReader = getdata(dsnCompType, dsnCompStr, mQuery)
+            dt = getdata(dsnCompType, dsnCompStr, mQuery)
             ' Only the first matching row is used. Any further rows for the same branch and code
             ' are ignored.
-            If lReader.Rows.Count >= 1 Then
+            If dt.Rows.Count >= 1 Then
                 ' A NULL description shows as empty text instead of failing on the DBNull
                 ' conversion.
-                gltobranch_desc.Text = IIf(IsDBNull(lReader.Rows(0)("acctdesc")), "", lReader.Rows(0)("acctdesc"))
+                gltobranch_desc.Text = IIf(IsDBNull(dt.Rows(0)("acctdesc")), "", dt.Rows(0)("acctdesc"))
             End If
         End If
         If Len(Trim(gltobranch.Text)) <> 0 And gltobranch_desc.Text = "" And AddMode >= 1 Then
@@ -99,16 +99,16 @@ Partial Public Class ICUpdtINT
         End If
     End Sub
     Private Sub glfmbranch_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles glfmbranch.LostFocus
-        Dim lReader As DataTable
+        Dim dt As DataTable
         glfmbranch_desc.Text = ""
 
         If Len(Trim(glfmbranch.Text)) <> 0 Then
             ' Same query as for the receiving account, but filtered on the sending branch code.
             mQuery = "Select * from glaccts" & sYearTag & " where brancode=" & Val(fmbrancode.Text) & " and acctcode='" & Replace(glfmbranch.Text, "'", "''") & "' "
-            lReader = getdata(dsnCompType, dsnCompStr, mQuery)
+            dt = getdata(dsnCompType, dsnCompStr, mQuery)
 
-            If lReader.Rows.Count >= 1 Then
-                glfmbranch_desc.Text = IIf(IsDBNull(lReader.Rows(0)("acctdesc")), "", lReader.Rows(0)("acctdesc"))
+            If dt.Rows.Count >= 1 Then
+                glfmbranch_desc.Text = IIf(IsDBNull(dt.Rows(0)("acctdesc")), "", dt.Rows(0)("acctdesc"))
             End If
 
         End If
@@ -146,7 +146,7 @@ Partial Public Class ICUpdtINT
     ''' type and number with the date, the item table, three signature blocks and an acknowledgement
     ''' note. Grid text is inserted as it stands.
     ''' </summary>
-    Private Function ConvertToHtmlFile() As String
+    Private Function ConvertToHtml() As String
         Dim strGrid As String
 
         Dim sb As StringBuilder

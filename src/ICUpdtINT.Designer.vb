@@ -11,12 +11,12 @@ Partial Class ICUpdtINT
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip
         Me.txtMessage = New System.Windows.Forms.ToolStripStatusLabel
         Me.MenuStrip = New System.Windows.Forms.MenuStrip
-        Me.GeneralLedgerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.CompanyProfileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.BranchLocationsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.FileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ExportToExcelToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ExportToPDFToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator
-        Me.UsersManagementToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.UserAccountsRestrictionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PrintPreviewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PrintToPrinterToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator
         Me.ExitToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem
         Me.ExitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -117,7 +117,7 @@ Partial Class ICUpdtINT
         'MenuStrip
         '
         Me.MenuStrip.BackColor = System.Drawing.Color.Lavender
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.GeneralLedgerToolStripMenuItem, Me.ExitToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileToolStripMenuItem, Me.ExitToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 4)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Padding = New System.Windows.Forms.Padding(8, 2, 0, 2)
@@ -125,41 +125,41 @@ Partial Class ICUpdtINT
         Me.MenuStrip.TabIndex = 8
         Me.MenuStrip.Text = "MenuStrip"
         '
-        'GeneralLedgerToolStripMenuItem
+        'FileToolStripMenuItem
         '
-        Me.GeneralLedgerToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CompanyProfileToolStripMenuItem, Me.BranchLocationsToolStripMenuItem, Me.ToolStripSeparator7, Me.UsersManagementToolStripMenuItem, Me.UserAccountsRestrictionToolStripMenuItem, Me.ToolStripSeparator8, Me.ExitToolStripMenuItem2})
-        Me.GeneralLedgerToolStripMenuItem.Name = "GeneralLedgerToolStripMenuItem"
-        Me.GeneralLedgerToolStripMenuItem.Size = New System.Drawing.Size(44, 24)
-        Me.GeneralLedgerToolStripMenuItem.Text = "&File"
+        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ExportToExcelToolStripMenuItem, Me.ExportToPDFToolStripMenuItem, Me.ToolStripSeparator7, Me.PrintPreviewToolStripMenuItem, Me.PrintToPrinterToolStripMenuItem, Me.ToolStripSeparator8, Me.ExitToolStripMenuItem2})
+        Me.FileToolStripMenuItem.Name = "FileToolStripMenuItem"
+        Me.FileToolStripMenuItem.Size = New System.Drawing.Size(44, 24)
+        Me.FileToolStripMenuItem.Text = "&File"
         '
-        'CompanyProfileToolStripMenuItem
+        'ExportToExcelToolStripMenuItem
         '
-        Me.CompanyProfileToolStripMenuItem.Name = "CompanyProfileToolStripMenuItem"
-        Me.CompanyProfileToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
-        Me.CompanyProfileToolStripMenuItem.Text = "Export to Excel"
+        Me.ExportToExcelToolStripMenuItem.Name = "ExportToExcelToolStripMenuItem"
+        Me.ExportToExcelToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
+        Me.ExportToExcelToolStripMenuItem.Text = "Export to Excel"
         '
-        'BranchLocationsToolStripMenuItem
+        'ExportToPDFToolStripMenuItem
         '
-        Me.BranchLocationsToolStripMenuItem.Name = "BranchLocationsToolStripMenuItem"
-        Me.BranchLocationsToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
-        Me.BranchLocationsToolStripMenuItem.Text = "Export to PDF"
+        Me.ExportToPDFToolStripMenuItem.Name = "ExportToPDFToolStripMenuItem"
+        Me.ExportToPDFToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
+        Me.ExportToPDFToolStripMenuItem.Text = "Export to PDF"
         '
         'ToolStripSeparator7
         '
         Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
         Me.ToolStripSeparator7.Size = New System.Drawing.Size(174, 6)
         '
-        'UsersManagementToolStripMenuItem
+        'PrintPreviewToolStripMenuItem
         '
-        Me.UsersManagementToolStripMenuItem.Name = "UsersManagementToolStripMenuItem"
-        Me.UsersManagementToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
-        Me.UsersManagementToolStripMenuItem.Text = "Print Preview"
+        Me.PrintPreviewToolStripMenuItem.Name = "PrintPreviewToolStripMenuItem"
+        Me.PrintPreviewToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
+        Me.PrintPreviewToolStripMenuItem.Text = "Print Preview"
         '
-        'UserAccountsRestrictionToolStripMenuItem
+        'PrintToPrinterToolStripMenuItem
         '
-        Me.UserAccountsRestrictionToolStripMenuItem.Name = "UserAccountsRestrictionToolStripMenuItem"
-        Me.UserAccountsRestrictionToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
-        Me.UserAccountsRestrictionToolStripMenuItem.Text = "Print to Printer"
+        Me.PrintToPrinterToolStripMenuItem.Name = "PrintToPrinterToolStripMenuItem"
+        Me.PrintToPrinterToolStripMenuItem.Size = New System.Drawing.Size(177, 24)
+        Me.PrintToPrinterToolStripMenuItem.Text = "Print to Printer"
         '
         'ToolStripSeparator8
         '

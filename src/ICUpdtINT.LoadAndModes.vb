@@ -47,18 +47,18 @@ Partial Public Class ICUpdtINT
 
     End Function
 
-    Private Sub OEUpdtSQT_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Str1 As String
-        Dim StrSql As String = ""
-        Str1 = Me.GetType.Assembly.GetName.Name
-        Str1 = (Str1 & ".dll")
+    Private Sub ICUpdtINT_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim StrFile As String
+        Dim StrVer As String = ""
+        StrFile = Me.GetType.Assembly.GetName.Name
+        StrFile = (StrFile & ".dll")
         ' If the component file is not found, the version text in the title is left empty.
-        If System.IO.File.Exists(sComponentPath & "\" & Str1) Then
+        If System.IO.File.Exists(sComponentPath & "\" & StrFile) Then
             Dim myFi
-            myFi = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & Str1)
-            StrSql = myFi.FileVersion.ToString
+            myFi = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & StrFile)
+            StrVer = myFi.FileVersion.ToString
         End If
-        Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") " & "Ver. " & StrSql
+        Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") " & "Ver. " & StrVer
 
         ' Each position of sAccess grants one right, in the order add, edit, delete, print. For
         ' example, "1101" allows everything except delete. Mid returns "" past the end of a short
@@ -313,23 +313,23 @@ Partial Public Class ICUpdtINT
 
         Dim sMsg As Object
         Dim dbDate As Date
-        Dim Str1 As String
+        Dim StrPostDate As String
 
         If AddMode = VariantType.Empty Then
             misErrors = VariantType.Empty
             dbDate = vochdate.Value
-            Str1 = ""
-            Str1 = getitem(dsnCompType, dsnCompStr, "select max(postdate) as postdate from adsetup ")
-            If IsDBNull(Str1) Then
+            StrPostDate = ""
+            StrPostDate = getitem(dsnCompType, dsnCompStr, "select max(postdate) as postdate from adsetup ")
+            If IsDBNull(StrPostDate) Then
 
             Else
-                If Len(Trim(Str1)) <= 0 Then
+                If Len(Trim(StrPostDate)) <= 0 Then
                 Else
                     ' The comparison is between strings, so sDtQuery must produce text that sorts
                     ' like a date and matches how postdate is stored. A voucher dated on or before
                     ' the latest posting date is refused. An empty or missing postdate puts no
                     ' limit on cancelling.
-                    If (Format(dbDate, sDtQuery) <= Trim(Str1)) Then
+                    If (Format(dbDate, sDtQuery) <= Trim(StrPostDate)) Then
                         sMsg = MsgBox("Cannot delete transactions in Posted Period", vbOKOnly, "WARNING")
                         misErrors = misErrors + 1
                     End If

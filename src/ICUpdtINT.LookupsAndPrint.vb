@@ -6,7 +6,7 @@ Partial Public Class ICUpdtINT
     ''' Runs after a grid cell is edited or a lookup key is pressed. It refills the item details,
     ''' rate and amount for the current row, then refreshes the totals.
     ''' </summary>
-    Private Sub Datagridupdate1(ByVal M_RowIndex As Double, ByVal MIs_HelpKey As Boolean, ByVal MIsEdit As Boolean)
+    Private Sub DataGridUpdate(ByVal M_RowIndex As Double, ByVal MIs_HelpKey As Boolean, ByVal MIsEdit As Boolean)
         Dim mdt As DataTable
         Dim sHelp As String
         ' Does nothing outside add/edit mode, on a read-only grid, or on an empty grid, because
@@ -337,14 +337,14 @@ Partial Public Class ICUpdtINT
         Me.TabControl1.SelectedTab = TabPage1
         Me.Cursor = Cursors.Default
 
-        Dim pFilename As String = ""
-        pFilename = ConvertToHtmlFile()
+        Dim pHtml As String = ""
+        pHtml = ConvertToHtml()
 
         Me.Cursor = Cursors.Default
         Dim rptHTM As New ShowHTMLRpt
         With rptHTM
             ' DocumentText renders the string itself as HTML markup; it does not load a file path.
-            rptHTM.WebBrowser1.DocumentText = pFilename
+            rptHTM.WebBrowser1.DocumentText = pHtml
             .ShowDialog()
         End With
     End Sub

@@ -376,19 +376,19 @@ Partial Public Class ICUpdtINT
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         ' Grid edits are handled only while AddMode is above Empty.
         If Not AddMode > 0 Then Exit Sub
-        Call Datagridupdate1(e.RowIndex, False, False)
+        Call DataGridUpdate(e.RowIndex, False, False)
     End Sub
 
     Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
         If Not AddMode > 0 Then Exit Sub
-        Call Datagridupdate1(e.RowIndex, False, True)
+        Call DataGridUpdate(e.RowIndex, False, True)
     End Sub
 
     Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown
         If Not AddMode > 0 Then Exit Sub
         Select Case e.KeyCode
             ' F2 always passes row 0, whatever row is current.
-            Case Keys.F2 : Call Datagridupdate1(0, True, True)
+            Case Keys.F2 : Call DataGridUpdate(0, True, True)
         End Select
     End Sub
 

@@ -5,7 +5,7 @@ Partial Public Class ICUpdtINT
         Dim bRetStat As Boolean
         Dim mtranSql, mLTrancode As String
         Dim maccrual As Double
-        Dim mLocacode, mFmLocacode As Double
+        Dim mFmLocacode, mToLocacode As Double
 
         Call RefrTotal()
         misErrors = VariantType.Empty
@@ -128,8 +128,8 @@ Partial Public Class ICUpdtINT
         End If
 
 
-        mLocacode = Val(getitem(dsnCompType, dsnCompStr, "select isnull(locacode,0) from icloca where brancode=" & Val(fmbrancode.Text) & ""))
-        mFmLocacode = Val(getitem(dsnCompType, dsnCompStr, "select isnull(locacode,0) from icloca where brancode=" & Val(tobrancode.Text) & ""))
+        mFmLocacode = Val(getitem(dsnCompType, dsnCompStr, "select isnull(locacode,0) from icloca where brancode=" & Val(fmbrancode.Text) & ""))
+        mToLocacode = Val(getitem(dsnCompType, dsnCompStr, "select isnull(locacode,0) from icloca where brancode=" & Val(tobrancode.Text) & ""))
         Dim MergeSql As String = ""
         Dim MergeArgs As New List(Of Object)
 
@@ -170,7 +170,7 @@ Partial Public Class ICUpdtINT
                 MergeSql = MergeSql & "Values(" & Val(fmbrancode.Text) & ",?,?," & mtranno & ","
                 MergeArgs.AddRange({vochtype.Text, vochno.Text})
                 MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
-                MergeSql = MergeSql & "" & mLocacode & ","
+                MergeSql = MergeSql & "" & mFmLocacode & ","
                 If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) = True Then
                     MergeSql = MergeSql & "0,"
                 Else
@@ -267,10 +267,10 @@ Partial Public Class ICUpdtINT
         If Len(Trim(mErrMessage)) <= 0 Then
 
             If Len(MergeSql) > 0 Then
-                Dim mInsParam As String = ""
+                Dim mInsError As String = ""
 
-                mInsParam = exec_sql(dsnCompType, dsnCompStr, MergeSql, MergeArgs.ToArray())
-                If Len(Trim(mInsParam)) > 0 Then
+                mInsError = exec_sql(dsnCompType, dsnCompStr, MergeSql, MergeArgs.ToArray())
+                If Len(Trim(mInsError)) > 0 Then
 
                     mQuery = "update ictran" & sYearTag & " set iscancel=0 "
                     mQuery = mQuery & "Where brancode=" & Val(fmbrancode.Text) & " and  vochtype=? and vochno=? "
@@ -279,7 +279,7 @@ Partial Public Class ICUpdtINT
                         MsgBox(mQuery & " - " & mErrMessage)
                         Exit Sub
                     Else
-                        MsgBox(mInsParam & " - " & MergeSql)
+                        MsgBox(mInsError & " - " & MergeSql)
                         Exit Sub
                     End If
                 End If
@@ -418,7 +418,7 @@ Partial Public Class ICUpdtINT
                                         MergeSql = MergeSql & "Values(" & Val(tobrancode.Text) & ",?,?," & mtranno & ","
                                         MergeArgs.AddRange({vochtype.Text, vochno.Text})
                                         MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
-                                        MergeSql = MergeSql & "" & mFmLocacode & ","
+                                        MergeSql = MergeSql & "" & mToLocacode & ","
                                         If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) = True Then
                                             MergeSql = MergeSql & "0,"
                                         Else
@@ -495,10 +495,10 @@ Partial Public Class ICUpdtINT
                             If Len(Trim(mErrMessage)) <= 0 Then
 
                                 If Len(MergeSql) > 0 Then
-                                    Dim mInsParam As String = ""
+                                    Dim mInsError As String = ""
 
-                                    mInsParam = exec_sql(dsnCompType, dsnCompStr, MergeSql, MergeArgs.ToArray())
-                                    If Len(Trim(mInsParam)) > 0 Then
+                                    mInsError = exec_sql(dsnCompType, dsnCompStr, MergeSql, MergeArgs.ToArray())
+                                    If Len(Trim(mInsError)) > 0 Then
 
                                         mQuery = "update ictran" & sYearTag & " set iscancel=0 "
                                         mQuery = mQuery & "Where brancode=" & Val(tobrancode.Text) & " and  vochtype=? and vochno=? "
@@ -507,7 +507,7 @@ Partial Public Class ICUpdtINT
                                             MsgBox(mQuery & " - " & mErrMessage)
                                             Exit Sub
                                         Else
-                                            MsgBox(mInsParam & " - " & MergeSql)
+                                            MsgBox(mInsError & " - " & MergeSql)
                                             Exit Sub
                                         End If
                                     End If

@@ -145,7 +145,7 @@ Module modCommon
     ''' Writes the grid as comma-separated text: the visible columns' header texts, then one line a
     ''' row, a value quoted where it holds a comma or a quote.
     ''' </summary>
-    Sub ExportToCsV(ByVal grid As DataGridView, ByVal fileName As String)
+    Sub ExportToCsv(ByVal grid As DataGridView, ByVal fileName As String)
         Dim cols As List(Of DataGridViewColumn) = grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList()
         Using sw As New IO.StreamWriter(fileName)
             sw.WriteLine(String.Join(",", cols.Select(Function(c) CsvValue(c.HeaderText))))

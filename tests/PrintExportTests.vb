@@ -19,7 +19,7 @@ Public Class PrintExportTests
     Sub ExportWritesTheGrid()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xls")
         Using f As ICUpdtINT = OpenForm("260900001")
-            Answering(Sub() f.CompanyProfileToolStripMenuItem.PerformClick(), SaveAs(file))
+            Answering(Sub() f.ExportToExcelToolStripMenuItem.PerformClick(), SaveAs(file))
         End Using
         Assert.Equal("ICUpdtINT.xls", LastSuggested)
         Assert.Equal({"#.,Code,>,Ref ItemCode,>,Description,Unit,Quantity,@Rate,Amount",
@@ -37,7 +37,7 @@ Public Class PrintExportTests
             g.Columns.Add("c", "Note")
             g.Columns("b").Visible = False
             g.Rows.Add("1", "x", "say ""hi""")
-            ExportToCsV(g, file)
+            ExportToCsv(g, file)
         End Using
         Assert.Equal({"""Item, code"",Note", "1,""say """"hi"""""""}, IO.File.ReadAllLines(file))
         IO.File.Delete(file)
@@ -46,7 +46,7 @@ Public Class PrintExportTests
     <Fact>
     Sub ExportOfAnEmptyGridRefused()
         Using f As ICUpdtINT = OpenForm()
-            Assert.Equal({"No Data Exist to Export!"}, Answering(Sub() f.CompanyProfileToolStripMenuItem.PerformClick(), Click("OK")))
+            Assert.Equal({"No Data Exist to Export!"}, Answering(Sub() f.ExportToExcelToolStripMenuItem.PerformClick(), Click("OK")))
         End Using
     End Sub
 
