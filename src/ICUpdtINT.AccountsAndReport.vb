@@ -44,14 +44,14 @@ Partial Public Class ICUpdtINT
         If AddMode < 1 Then Exit Sub
         ' The lookup uses the receiving branch from tobrancode, while the sending-branch fields
         ' use fmbrancode. A non-numeric branch code is passed as 0.
-        Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), gltobranch.Text, "acctcode", Val(tobrancode.Text), "") : If sHelp <> "" Then gltobranch.Text = sHelp
+        Dim sHelp As String = HelpShow("acctcode", Me.Name, gltobranch.Text, "acctcode", Val(tobrancode.Text), "") : If sHelp <> "" Then gltobranch.Text = sHelp
         gltobranch.Focus()
     End Sub
 
     Private Sub gltobranch_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gltobranch.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), gltobranch.Text, "acctcode", Val(tobrancode.Text), "") : If sHelp <> "" Then gltobranch.Text = sHelp
+            Dim sHelp As String = HelpShow("acctcode", Me.Name, gltobranch.Text, "acctcode", Val(tobrancode.Text), "") : If sHelp <> "" Then gltobranch.Text = sHelp
             gltobranch.Focus()
         End If
     End Sub
@@ -87,14 +87,14 @@ Partial Public Class ICUpdtINT
         ' Same rule as on the receiving side: the lookup works only while adding and uses the
         ' branch in fmbrancode.
         If AddMode < 1 Then Exit Sub
-        Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "") : If sHelp <> "" Then glfmbranch.Text = sHelp
+        Dim sHelp As String = HelpShow("acctcode", Me.Name, glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "") : If sHelp <> "" Then glfmbranch.Text = sHelp
         glfmbranch.Focus()
     End Sub
 
     Private Sub glfmbranch_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles glfmbranch.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            Dim sHelp As String = HelpShow("acctcode", CStr(Me.Name), glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "") : If sHelp <> "" Then glfmbranch.Text = sHelp
+            Dim sHelp As String = HelpShow("acctcode", Me.Name, glfmbranch.Text, "acctcode", Val(fmbrancode.Text), "") : If sHelp <> "" Then glfmbranch.Text = sHelp
             glfmbranch.Focus()
         End If
     End Sub
@@ -147,13 +147,9 @@ Partial Public Class ICUpdtINT
     ''' note. Grid text is inserted as it stands.
     ''' </summary>
     Private Function ConvertToHtml() As String
-        Dim strGrid As String
-
         Dim sb As StringBuilder
 
         Dim i As Integer
-
-        strGrid = ""
 
 
         sb = New StringBuilder()
@@ -284,8 +280,7 @@ Partial Public Class ICUpdtINT
         sb.Append("</body>")
         sb.Append("</html>")
 
-        strGrid = sb.ToString()
-        Return strGrid
+        Return sb.ToString()
     End Function
 
     Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick

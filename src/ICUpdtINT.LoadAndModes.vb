@@ -10,30 +10,30 @@ Partial Public Class ICUpdtINT
             Case System.Windows.Forms.Keys.Enter
                 ' The runtime type name is matched exactly. Controls derived from these types do
                 ' not match, so Enter keeps its normal handling on them.
-                Select Case ActiveControl.GetType.Name.Trim.ToString.ToUpper
-                    Case "NumericUpDown".ToUpper
+                Select Case ActiveControl.GetType.Name.ToUpper
+                    Case "NUMERICUPDOWN"
                         ' Enter moves focus to the next control, the same way Tab does.
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "TextBox".ToUpper
+                    Case "TEXTBOX"
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "RadioButton".ToUpper
+                    Case "RADIOBUTTON"
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "DateTimePicker".ToUpper
+                    Case "DATETIMEPICKER"
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "ComboBox".ToUpper
+                    Case "COMBOBOX"
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "Checkbox".ToUpper
+                    Case "CHECKBOX"
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "TabControl".ToUpper
+                    Case "TABCONTROL"
                         SendKeys.Send("{tab}")
                         Return True
-                    Case "Splitcontainer".ToUpper
+                    Case "SPLITCONTAINER"
 
                     Case Else
                         Return MyBase.ProcessCmdKey(msg, keyData)
@@ -141,7 +141,7 @@ Partial Public Class ICUpdtINT
                     vochno.Text = "**NEW**"
                     ' The formatted string is converted back to a Date on assignment, so
                     ' sDTDefaultFMT must be a format the current culture can parse.
-                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT).ToString
+                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT)
                     fmbrancode.Text = sBranCode
                 End If
             Else
@@ -154,7 +154,7 @@ Partial Public Class ICUpdtINT
                     If drDocu1.Rows.Count >= 1 Then
                         isCancel.Visible = IIf(IsDBNull(drDocu1.Rows(0).Item("iscancel")), False, IIf(drDocu1.Rows(0).Item("iscancel") <= 0, False, True))
                         vochno.Text = IIf(IsDBNull(drDocu1.Rows(0).Item("vochno")), "", drDocu1.Rows(0).Item("vochno"))
-                        vochdate.Value = Format(drDocu1.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
+                        vochdate.Value = Format(drDocu1.Rows(0).Item("vochdate"), sDTDefaultFMT)
                         ' Val turns a non-numeric branch code into 0. A NULL branch code is also
                         ' shown as 0.
                         tobrancode.Text = IIf(IsDBNull(drDocu1.Rows(0).Item("tobrancode")), 0, Val(drDocu1.Rows(0).Item("tobrancode")))

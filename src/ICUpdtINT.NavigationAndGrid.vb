@@ -85,7 +85,7 @@ Partial Public Class ICUpdtINT
             ' With AllowUserToAddRows off, there is no placeholder row in the count. Three
             ' existing rows give the new row the number 4.
             idx = .Rows.Count
-            .Rows.Add(New Object() {Val(idx.ToString) + 1})
+            .Rows.Add(New Object() {idx + 1})
         End With
         On Error GoTo 0
         DataGridView1.Focus()

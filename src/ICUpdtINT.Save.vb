@@ -4,7 +4,6 @@ Partial Public Class ICUpdtINT
     Private Sub cmdsav_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSav.Click
         Dim bRetStat As Boolean
         Dim mtranSql, mLTrancode As String
-        Dim maccrual As Double
         Dim mFmLocacode, mToLocacode As Double
 
         Call RefrTotal()
@@ -82,7 +81,7 @@ Partial Public Class ICUpdtINT
         Else
             mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,vochdate,iscancel,cancuser,cancdttm,entruser,entrdttm) "
             mQuery = mQuery & "Values(" & Val(fmbrancode.Text) & ",?,"
-            mQuery = mQuery & "?,'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "?,'" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "0,'','',?,'" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
 
@@ -97,7 +96,7 @@ Partial Public Class ICUpdtINT
         If Len(Trim(mErrMessage)) <= 0 Then
 
             mQuery = "Update glmast" & sYearTag & " Set "
-            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "tobrancode=" & Val(tobrancode.Text) & ","
             mQuery = mQuery & "fmbrancode=" & Val(fmbrancode.Text) & ","
             mQuery = mQuery & "corrcode=?,"
@@ -134,8 +133,6 @@ Partial Public Class ICUpdtINT
         Dim MergeArgs As New List(Of Object)
 
 
-        maccrual = 0
-
         MergeSql = ""
 
 
@@ -169,7 +166,7 @@ Partial Public Class ICUpdtINT
                 MergeSql = MergeSql & "iscancel) "
                 MergeSql = MergeSql & "Values(" & Val(fmbrancode.Text) & ",?,?," & mtranno & ","
                 MergeArgs.AddRange({vochtype.Text, vochno.Text})
-                MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
+                MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd") & "',"
                 MergeSql = MergeSql & "" & mFmLocacode & ","
                 If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) = True Then
                     MergeSql = MergeSql & "0,"
@@ -361,7 +358,7 @@ Partial Public Class ICUpdtINT
                             If Len(Trim(mErrMessage)) <= 0 Then
 
                                 mQuery = "Update glmast" & sYearTag & " Set "
-                                mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+                                mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
                                 mQuery = mQuery & "tobrancode=" & Val(tobrancode.Text) & ","
                                 mQuery = mQuery & "fmbrancode=" & Val(fmbrancode.Text) & ","
                                 mQuery = mQuery & "corrcode=?,"
@@ -417,7 +414,7 @@ Partial Public Class ICUpdtINT
                                         MergeSql = MergeSql & "iscancel) "
                                         MergeSql = MergeSql & "Values(" & Val(tobrancode.Text) & ",?,?," & mtranno & ","
                                         MergeArgs.AddRange({vochtype.Text, vochno.Text})
-                                        MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
+                                        MergeSql = MergeSql & "'" & Format(vochdate.Value, "yyyy-MM-dd") & "',"
                                         MergeSql = MergeSql & "" & mToLocacode & ","
                                         If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) = True Then
                                             MergeSql = MergeSql & "0,"
